@@ -192,8 +192,8 @@ repeat:
 
     Private Sub tree1_AfterSelect(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tree1.AfterSelect
 
-        ' Country nodes that have channels only expand and never start playback.
-        If tree1.SelectedNode.Nodes.Count > 0 Then Exit Sub
+        ' Country nodes, with or without channels, only expand and never start playback.
+        If tree1.SelectedNode.Level = 0 Then Exit Sub
 
         Dim rs As New ADODB.Recordset
         Dim sSQL As String
@@ -204,8 +204,10 @@ repeat:
         rs.Open(sSQL, cn, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
 
         ' With autoStart on, setting URL starts the stream at once.
-        wmp1.settings.autoStart = True
-        wmp1.URL = rs.Fields("TvURL").Value
+        If rs.EOF = False Then
+            wmp1.settings.autoStart = True
+            wmp1.URL = rs.Fields("TvURL").Value
+        End If
 
         rs.Close()
         cn.Close()
@@ -270,9 +272,8 @@ repeat:
         filename = ofd1.FileName
         If filename = "" Then Exit Sub
 
-        ' A confirmation is asked only for these three UI cultures. Under any other culture,
-        ' result still holds the open-dialog answer and the copy goes ahead.
-        If Threading.Thread.CurrentThread.CurrentUICulture.ToString = "en-US" Then
+        ' The confirmation is asked in Czech or Russian under those UI cultures, else in English.
+        If Threading.Thread.CurrentThread.CurrentUICulture.ToString <> "cs-CZ" And Threading.Thread.CurrentThread.CurrentUICulture.ToString <> "ru-RU" Then
             result = MessageBox.Show("Are you sure to copy '" & filename & "' to '" & Application.StartupPath & "\zalvotia.dld'?", "", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
         End If
 
@@ -286,8 +287,9 @@ repeat:
 
         If result = Windows.Forms.DialogResult.No Then Exit Sub
 
-        ' This overwrites the live database. The list is not reloaded after the copy.
+        ' This overwrites the live database, and the list is reloaded from it.
         FileCopy(filename, Application.StartupPath & "\zalvotia.dld")
+        tree1_fill()
 
 
     End Sub

@@ -5,8 +5,11 @@ Public Class MainWindowTests
 
     <Fact> Public Sub ChannelHandsItsAddressToPlayerAndCountryStartsNothing()
         Harness.FreshDatabase()
+        Harness.Sql("INSERT INTO Countries (CountryName) VALUES (@p0)", "Hungary")
         Using tv As frmTV = Harness.OpenWindow()
             Dim country As TreeNode = tv.tree1.Nodes(1)
+            tv.tree1.SelectedNode = tv.tree1.Nodes(2)
+            Assert.Equal("", tv.wmp1.URL)
             tv.tree1.SelectedNode = country
             Assert.Equal("", tv.wmp1.URL)
             tv.tree1.SelectedNode = country.Nodes(0)
