@@ -1,7 +1,7 @@
 Imports Microsoft.Win32
 Imports System.Reflection
 
-''' <summary>Jobs 1, 2, 3, 5, 6 and 10: the trial count, its expiry, the channel list, registration, buying online and a database that can't be opened.</summary>
+''' <summary>The trial count, its expiry, the channel list, registration, buying online and a database that can't be opened.</summary>
 Public Class LicenceTests
 
     <Fact> Public Sub FirstStartAddsTrialRowAndListsChannels()

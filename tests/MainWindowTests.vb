@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>Jobs 4, 7, 8 and 9 on the trial-state window: play a channel, About, Backup and Restore.</summary>
+''' <summary>On the trial-state window: play a channel, About, Backup and Restore.</summary>
 Public Class MainWindowTests
 
     <Fact> Public Sub ChannelHandsItsAddressToPlayerAndCountryStartsNothing()
