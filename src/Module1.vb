@@ -12,7 +12,6 @@ Module Module1
     ''' </summary>
     Public Sub cnOpen()
         Dim s As String
-        s = ""
         s = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\zalvotia.dld;Jet OLEDB:Database Password=YOUR_DB_PASSWORD"
         Try
             cn.Open(s)

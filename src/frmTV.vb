@@ -141,7 +141,6 @@ repeat:
 
         Dim rs As New ADODB.Recordset
         Dim sSQL As String
-        sSQL = ""
 
 
         Call cnOpen()
@@ -159,7 +158,7 @@ repeat:
             node.SelectedImageIndex = 1
 
             Dim rs2 As New ADODB.Recordset
-            Dim SSQL2 As String = ""
+            Dim SSQL2 As String
             SSQL2 = "SELECT*FROM tv WHERE CountryID=" & Val(node.Name) & " ORDER BY TvName"
             ' This opens one nested recordset per country on the shared connection. It is closed
             ' before the next country is read.
@@ -197,7 +196,6 @@ repeat:
 
         Dim rs As New ADODB.Recordset
         Dim sSQL As String
-        sSQL = ""
 
         Call cnOpen()
         sSQL = "SELECT*FROM tv WHERE TvID=" & Val(tree1.SelectedNode.Name)
