@@ -101,11 +101,10 @@ Back:
     End Sub
 
     Private Sub LinkLabel1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
-        Dim OLDstr, s As String
-        Dim j As Integer
-        OLDstr = "c:/program files/internet explorer/iexplore"
-        s = OLDstr & " http://www.vendor.example"
-        j = Shell(s, 1)
+        Dim browserPath, s As String
+        browserPath = "c:/program files/internet explorer/iexplore"
+        s = browserPath & " http://www.vendor.example"
+        Shell(s, AppWinStyle.NormalFocus)
     End Sub
 
 End Class
